@@ -30,8 +30,8 @@ Public Class Form1
         fileName = Application.StartupPath & "\Test.xls"
         xlapp.Visible = False
         wbook = xlapp.Workbooks.Open(fileName)
-        For Each wsht In wbook.Sheets
-            arr.Add(wsht.Name)
+        For Each sht As Excel.Worksheet In wbook.Sheets
+            arr.Add(sht.Name)
         Next
         For X = 0 To arr.Count - 1
             MsgBox(arr.Item(X).ToString)
