@@ -29,7 +29,9 @@ Public Class Form1
 
         fileName = Application.StartupPath & "\Test.xls"
         xlapp.Visible = False
-        wbook = xlapp.Workbooks.Open(fileName)
+        ' The workbook opened at load stays open; opening it again would ask Excel, hidden, to
+        ' discard the edits not yet saved.
+        If wbook Is Nothing Then wbook = xlapp.Workbooks.Open(fileName)
         For Each sht As Excel.Worksheet In wbook.Sheets
             arr.Add(sht.Name)
         Next
