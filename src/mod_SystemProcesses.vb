@@ -1,14 +1,14 @@
 Module mod_SystemProcesses
 
-    Private Declare Function Process32First Lib "kernel32" (ByVal hSnapshot As Long, ByVal lppe As PROCESSENTRY32) As Long
-    Private Declare Function Process32Next Lib "kernel32" (ByVal hSnapshot As Long, ByVal lppe As PROCESSENTRY32) As Long
+    Private Declare Function Process32First Lib "kernel32" (ByVal hSnapshot As Long, ByRef lppe As PROCESSENTRY32) As Long
+    Private Declare Function Process32Next Lib "kernel32" (ByVal hSnapshot As Long, ByRef lppe As PROCESSENTRY32) As Long
     Private Declare Function CloseHandle Lib "Kernel32.dll" (ByVal Handle As Long) As Long
     Private Declare Function OpenProcess Lib "Kernel32.dll" (ByVal dwDesiredAccessas As Long, ByVal bInheritHandle As Long, ByVal dwProcId As Long) As Long
-    Private Declare Function EnumProcesses Lib "psapi.dll" (ByRef lpidProcess As Long, ByVal cb As Long, ByRef cbNeeded As Long) As Long
+    Private Declare Function EnumProcesses Lib "psapi.dll" (ByRef lpidProcess As Integer, ByVal cb As Long, ByRef cbNeeded As Long) As Long
     Private Declare Function GetModuleFileNameExA Lib "psapi.dll" (ByVal hProcess As Long, ByVal hModule As Long, ByVal ModuleName As String, ByVal nSize As Long) As Long
     Private Declare Function EnumProcessModules Lib "psapi.dll" (ByVal hProcess As Long, ByRef lphModule As Long, ByVal cb As Long, ByRef cbNeeded As Long) As Long
     Private Declare Function CreateToolhelp32Snapshot Lib "kernel32" (ByVal dwFlags As Long, ByVal th32ProcessID As Long) As Long
-    Private Declare Function GetVersionEx Lib "kernel32" Alias "GetVersionExA" (ByVal lpVersionInformation As OSVERSIONINFO) As Long
+    Private Declare Function GetVersionEx Lib "kernel32" Alias "GetVersionExA" (ByRef lpVersionInformation As OSVERSIONINFO) As Long
     Private Declare Function TerminateProcess Lib "kernel32" (ByVal hProcess As Long, ByVal uExitCode As Long) As Long
 
     Private Const PROCESS_TERMINATE = &H1
@@ -18,25 +18,25 @@ Module mod_SystemProcesses
     Private Const TH32CS_SNAPPROCESS = &H2
 
     Private Structure OSVERSIONINFO
-        Dim dwOSVersionInfoSize As Long
-        Dim dwMajorVersion As Long
-        Dim dwMinorVersion As Long
-        Dim dwBuildNumber As Long
-        Dim dwPlatformId As Long
-        Dim szCSDVersion As String
+        Dim dwOSVersionInfoSize As Integer
+        Dim dwMajorVersion As Integer
+        Dim dwMinorVersion As Integer
+        Dim dwBuildNumber As Integer
+        Dim dwPlatformId As Integer
+        <VBFixedString(128), MarshalAs(UnmanagedType.ByValTStr, SizeConst:=128)> Dim szCSDVersion As String
     End Structure
 
     Private Structure PROCESSENTRY32
-        Dim dwSize As Long
-        Dim cntUsage As Long
-        Dim th32ProcessID As Long
-        Dim th32DefaultHeapID As Long
-        Dim th32ModuleID As Long
-        Dim cntThreads As Long
-        Dim th32ParentProcessID As Long
-        Dim pcPriClassBase As Long
-        Dim dwFlags As Long
-        Dim szExeFile As String
+        Dim dwSize As Integer
+        Dim cntUsage As Integer
+        Dim th32ProcessID As Integer
+        Dim th32DefaultHeapID As Integer
+        Dim th32ModuleID As Integer
+        Dim cntThreads As Integer
+        Dim th32ParentProcessID As Integer
+        Dim pcPriClassBase As Integer
+        Dim dwFlags As Integer
+        <VBFixedString(260), MarshalAs(UnmanagedType.ByValTStr, SizeConst:=260)> Dim szExeFile As String
     End Structure
 
     Private Function CheckVersion() As Long
@@ -53,7 +53,7 @@ Module mod_SystemProcesses
         Dim cbNeeded As Long
         Dim ModulesNeeded As Long
         Dim Ret As Long
-        Dim ProcessesList() As Long
+        Dim ProcessesList() As Integer
         Dim lPid As Long
         Dim lIndex As Integer
         Dim hProcess As Long
@@ -77,9 +77,9 @@ Module mod_SystemProcesses
 
             Do While (Ret <> 0)
 
-                ' The name is null-terminated, so everything from the first null on is dropped,
-                ' followed by any path up to the last backslash.
-                s = Left$(uProcess.szExeFile, InStr(uProcess.szExeFile, vbNullChar) - 1)
+                ' The name comes back cut at its first null; any path up to the last backslash is
+                ' dropped.
+                s = uProcess.szExeFile
                 s = Mid$(s, (InStrRev(s, "\") + 1))
                 If InStr(s, vbNullChar) Then
                     s = Left$(s, InStr(s, vbNullChar) - 1)
