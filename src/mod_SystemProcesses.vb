@@ -85,15 +85,16 @@ Module mod_SystemProcesses
                     s = Left$(s, InStr(s, vbNullChar) - 1)
                 End If
 
-                Ret = Process32Next(NewSnap, uProcess)
-
                 ' Compare mode 1 is a text comparison, so "EXCEL.EXE" matches "excel.exe".
                 If StrComp(sEXE, s, 1) = 0 Then
                     lPid = uProcess.th32ProcessID
                     Exit Do
                 End If
 
+                Ret = Process32Next(NewSnap, uProcess)
+
             Loop
+            Call CloseHandle(NewSnap)
 
         Else
 
