@@ -163,7 +163,7 @@ Module mod_SystemProcesses
 
     ''' <summary>
     ''' Repeats the lookup and kills each match until the lookup returns 0, so every running copy is
-    ''' closed, not just the first. The result is always True.
+    ''' closed, not just the first. A copy that cannot be opened or killed ends it with False.
     ''' </summary>
     Public Function TerminateEXE(ByVal sEXE As String) As Boolean
 
@@ -174,8 +174,9 @@ Module mod_SystemProcesses
             If Success Then
                 Dim hProcess As Long
                 hProcess = OpenProcess(PROCESS_TERMINATE, 0, Success)
-                Call TerminateProcess(hProcess, 0)
+                TerminateEXE = TerminateProcess(hProcess, 0) <> 0
                 Call CloseHandle(hProcess)
+                If Not TerminateEXE Then Exit Function
             End If
 
         Loop Until Success = 0
