@@ -96,10 +96,10 @@ Public Class Form1
         ' Excel 8.0 means the .xls format; by default Jet takes the first sheet row as column
         ' names.
         Dim cn As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Test.xls" & ";Extended Properties=""Excel 8.0;"""
-        Dim btn As New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM [Sheet1$]", cn)
+        Dim myDataAdapter As New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM [Sheet1$]", cn)
 
         ' Fill the dataset.
-        btn.Fill(myDataSet)
+        myDataAdapter.Fill(myDataSet)
 
         ' Bind the DataSet to the DataGrid control.
         Try
@@ -129,9 +129,7 @@ Public Class Form1
             Type.Missing, _
             Type.Missing)
         Catch ex As Exception
-            Dim sMsg As String = ex.ToString
-
-            MessageBox.Show(sMsg, "ERROR: " & fileName & " : File in use or protected")
+            MessageBox.Show(ex.ToString, "ERROR: " & fileName & " : File in use or protected")
 
         End Try
 
