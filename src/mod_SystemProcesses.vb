@@ -3,7 +3,7 @@ Module mod_SystemProcesses
     Private Declare Function Process32First Lib "kernel32" (ByVal hSnapshot As Long, ByRef lppe As PROCESSENTRY32) As Long
     Private Declare Function Process32Next Lib "kernel32" (ByVal hSnapshot As Long, ByRef lppe As PROCESSENTRY32) As Long
     Private Declare Function CloseHandle Lib "Kernel32.dll" (ByVal Handle As Long) As Long
-    Private Declare Function OpenProcess Lib "Kernel32.dll" (ByVal dwDesiredAccessas As Long, ByVal bInheritHandle As Long, ByVal dwProcId As Long) As Long
+    Private Declare Function OpenProcess Lib "Kernel32.dll" (ByVal dwDesiredAccess As Long, ByVal bInheritHandle As Long, ByVal dwProcId As Long) As Long
     Private Declare Function EnumProcesses Lib "psapi.dll" (ByRef lpidProcess As Integer, ByVal cb As Long, ByRef cbNeeded As Long) As Long
     Private Declare Function GetModuleFileNameExA Lib "psapi.dll" (ByVal hProcess As Long, ByVal hModule As Long, ByVal ModuleName As String, ByVal nSize As Long) As Long
     Private Declare Function EnumProcessModules Lib "psapi.dll" (ByVal hProcess As Long, ByRef lphModule As Long, ByVal cb As Long, ByRef cbNeeded As Long) As Long
@@ -85,8 +85,8 @@ Module mod_SystemProcesses
                     s = Left$(s, InStr(s, vbNullChar) - 1)
                 End If
 
-                ' Compare mode 1 is a text comparison, so "EXCEL.EXE" matches "excel.exe".
-                If StrComp(sEXE, s, 1) = 0 Then
+                ' vbTextCompare ignores case, so "EXCEL.EXE" matches "excel.exe".
+                If StrComp(sEXE, s, vbTextCompare) = 0 Then
                     lPid = uProcess.th32ProcessID
                     Exit Do
                 End If
@@ -138,7 +138,7 @@ Module mod_SystemProcesses
                             s = Left$(s, InStr(s, vbNullChar) - 1)
                         End If
 
-                        If StrComp(sEXE, s, 1) = 0 Then
+                        If StrComp(sEXE, s, vbTextCompare) = 0 Then
                             lPid = ProcessesList(lIndex)
                             ' If you want to kill the process return the handle / lpidProcess instead.
                             bFound = True
@@ -167,19 +167,19 @@ Module mod_SystemProcesses
     ''' </summary>
     Public Function TerminateEXE(ByVal sEXE As String) As Boolean
 
-        Dim Success As Long
+        Dim lPid As Long
 
         Do
-            Success = GetEXEProcessID(sEXE)
-            If Success Then
+            lPid = GetEXEProcessID(sEXE)
+            If lPid Then
                 Dim hProcess As Long
-                hProcess = OpenProcess(PROCESS_TERMINATE, 0, Success)
+                hProcess = OpenProcess(PROCESS_TERMINATE, 0, lPid)
                 TerminateEXE = TerminateProcess(hProcess, 0) <> 0
                 Call CloseHandle(hProcess)
                 If Not TerminateEXE Then Exit Function
             End If
 
-        Loop Until Success = 0
+        Loop Until lPid = 0
 
         TerminateEXE = True
 
