@@ -12,23 +12,16 @@ Namespace Global.Excel
         Public Property DisplayAlerts As Boolean
         Public ReadOnly Property Workbooks As New Workbooks
 
-        ' Lets go of the instance's workbooks.
+        ' The workbooks hold no file open, so there is nothing to let go.
         Public Sub Quit()
-            Workbooks.books.Clear()
         End Sub
     End Class
 
     Public Class Workbooks
-        Friend books As New Dictionary(Of String, Workbook)(StringComparer.OrdinalIgnoreCase)
-
-        ' As Excel does, a file this instance already has open hands back the open workbook.
         Public Function Open(ByVal Filename As String) As Workbook
-            If Not books.ContainsKey(Filename) Then
-                Using stream As New IO.FileStream(Filename, IO.FileMode.Open, IO.FileAccess.Read)
-                    books(Filename) = New Workbook(New NPOI.HSSF.UserModel.HSSFWorkbook(stream))
-                End Using
-            End If
-            Return books(Filename)
+            Using stream As New IO.FileStream(Filename, IO.FileMode.Open, IO.FileAccess.Read)
+                Return New Workbook(New NPOI.HSSF.UserModel.HSSFWorkbook(stream))
+            End Using
         End Function
     End Class
 
